@@ -140,9 +140,9 @@ Namespace ASP
             ' string, and the resource text written next carries on from it. These three writes
             ' must stay in this order.
             __w.Write(RadMultiPage1.ClientID)
-            ' Writes 5433 bytes starting at offset 0 of the string resource registered in
+            ' Writes 846 bytes starting at offset 0 of the string resource registered in
             ' FrameworkInitialize. The offset and length must match that resource exactly.
-            Me.WriteUTF8ResourceString(__w, 0, 5433, True)
+            Me.WriteUTF8ResourceString(__w, 0, 846, True)
         End Sub
 
         <DebuggerNonUserCode()>
@@ -1024,7 +1024,6 @@ Namespace ASP
             ' within the box.
             ctrl.TextMode = TextBoxMode.MultiLine
             ctrl.Rows = 14
-            ctrl.ValidateRequestMode = ValidateRequestMode.Disabled
             Return ctrl
         End Function
 
@@ -1274,7 +1273,6 @@ Namespace ASP
             ' The page is tied to both the .aspx and the .aspx.vb files listed in the constructor,
             ' so a change to either one invalidates this compiled page.
             AddWrappedFileDependencies(__fileDependencies)
-            ValidateRequestMode = ValidateRequestMode.Disabled
         End Sub
 
         <DebuggerNonUserCode()>
