@@ -1,0 +1,1 @@
+INSERT INTO [SystemSettings] ([BuildNo], [DBLocation]) VALUES (8000, [DBLocationValue]);

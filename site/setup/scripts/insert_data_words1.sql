@@ -1,0 +1,1 @@
+INSERT INTO [WordList] ([Word]) VALUES ('apple'), ('anchor'), ('arrow'), ('autumn');

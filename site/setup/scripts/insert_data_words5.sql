@@ -1,0 +1,1 @@
+INSERT INTO [WordList] ([Word]) VALUES ('eagle'), ('ember'), ('engine'), ('echo');
