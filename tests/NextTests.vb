@@ -1,0 +1,43 @@
+Imports System.IO
+Imports System.Text.RegularExpressions
+
+''' <summary>Jobs 5 and 6: Next on both tabs installs the database and moves the wizard on.</summary>
+Public Class NextTests
+
+    <Fact>
+    Public Sub NextOnCreateNewDatabaseInstallsWithAGeneratedAccount()
+        Site.Execute("master", "DROP DATABASE IF EXISTS [passwordstate]; DROP USER IF EXISTS [passwordstate_user]")
+        Dim browser As Browser = TestConnectionTests.TestCreateTab("localhost", SaPassword)
+        TestConnectionTests.AssertConnectionOkay(browser)
+        browser.PostBack("NextButton")
+
+        Assert.Equal("/setup/systemsettings.aspx", browser.Location)
+        Assert.Equal("System Settings", File.ReadAllText(SiteFile("App_Data/SetupStage.txt")))
+        Dim account As String = File.ReadAllText(SiteFile("setup/scripts/create_sql_account.sql"))
+        Dim password As String = Regex.Match(account, "CREATE LOGIN \[passwordstate_user\] WITH PASSWORD = '([^']{20})'").Groups(1).Value
+        Assert.NotEqual("", password)
+        Assert.Contains("Data Source=localhost;Initial Catalog=passwordstate;Persist Security Info=True;User ID=passwordstate_user;Password=" & password & """",
+                        File.ReadAllText(SiteFile("web.config")))
+        Using connection = Site.Connect("passwordstate", "passwordstate_user", password)
+            Assert.True(Site.HasRows(connection, "SELECT 1 FROM [SystemSettings] WHERE [BuildNo] = 8000 AND [DBLocation] = 0"))
+            Assert.True(Site.HasRows(connection, "SELECT 1 FROM [WordList] WHERE [Word] = 'kettle'"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NextOnABlankAzureDatabaseInstallsThereWithTheTypedLogin()
+        Dim browser As Browser = TestConnectionTests.TestBlankTab("1")
+        TestConnectionTests.AssertConnectionOkay(browser)
+        browser.PostBack("NextButton")
+
+        Assert.Equal("/setup/systemsettings.aspx", browser.Location)
+        Assert.Equal("System Settings", File.ReadAllText(SiteFile("App_Data/SetupStage.txt")))
+        Assert.Contains("Data Source=localhost\SQLEXPRESS;Initial Catalog=" & TestConnectionTests.BlankDatabase & ";Persist Security Info=True;User ID=" &
+                        TestConnectionTests.BlankLogin & ";Password=" & TestConnectionTests.BlankPassword & """", File.ReadAllText(SiteFile("web.config")))
+        Using connection = Site.Connect(TestConnectionTests.BlankDatabase, TestConnectionTests.BlankLogin, TestConnectionTests.BlankPassword)
+            Assert.True(Site.HasRows(connection, "SELECT 1 FROM [SystemSettings] WHERE [BuildNo] = 8000 AND [DBLocation] = 1"))
+            Assert.True(Site.HasRows(connection, "SELECT 1 FROM [WordList] WHERE [Word] = 'apple'"))
+        End Using
+    End Sub
+
+End Class

@@ -1,0 +1,64 @@
+Imports System.Data.OleDb
+Imports System.IO
+
+''' <summary>
+''' The deployed copy of the site the page runs in (RUN_DIR/site), and the SQL Server stand-in
+''' reached as sa through the OleDb stand-in.
+''' </summary>
+Public Module Site
+
+    Public ReadOnly Property Root As String
+        Get
+            Dim repository As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
+            Return Path.Combine(If(Environment.GetEnvironmentVariable("RUN_DIR"), Path.Combine(repository, ".run")), "site")
+        End Get
+    End Property
+
+    Public Function SiteFile(ByVal name As String) As String
+        Return Path.Combine(Root, name)
+    End Function
+
+    ''' <summary>Puts the wizard at a stage and role, restores web.config and empties the install log.</summary>
+    Public Sub Reset(ByVal Optional stage As String = "Database Settings", ByVal Optional role As String = "Primary")
+        File.WriteAllText(SiteFile("App_Data/SetupStage.txt"), stage)
+        File.WriteAllText(SiteFile("App_Data/HighAvailability.txt"), role)
+        File.Delete(SiteFile("App_Data/InstallLog.txt"))
+        Dim repository As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
+        File.Copy(Path.Combine(repository, "site", "web.config"), SiteFile("web.config"), True)
+    End Sub
+
+    Public ReadOnly Property SaPassword As String
+        Get
+            Return Environment.GetEnvironmentVariable("SQL_SA_PASSWORD")
+        End Get
+    End Property
+
+    Public Function Connect(ByVal database As String, ByVal Optional login As String = "sa", ByVal Optional password As String = Nothing) As OleDbConnection
+        Dim connection As New OleDbConnection("Provider=SQLNCLI11;Data Source=localhost;Initial Catalog=" & database &
+                                              ";User ID=" & login & ";Password=" & If(password, SaPassword))
+        connection.Open()
+        Return connection
+    End Function
+
+    Public Sub Execute(ByVal database As String, ByVal sql As String)
+        Using connection As OleDbConnection = Connect(database), command As New OleDbCommand(sql, connection)
+            command.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    Public Function HasRows(ByVal connection As OleDbConnection, ByVal sql As String) As Boolean
+        Using command As New OleDbCommand(sql, connection), reader As OleDbDataReader = command.ExecuteReader()
+            Return reader.HasRows
+        End Using
+    End Function
+
+    Public Function DatabaseExists(ByVal name As String) As Boolean
+        Try
+            Connect(name).Dispose()
+            Return True
+        Catch unknown As Exception When unknown.Message.StartsWith("Unknown database")
+            Return False
+        End Try
+    End Function
+
+End Module
