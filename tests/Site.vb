@@ -7,10 +7,12 @@ Imports System.IO
 ''' </summary>
 Public Module Site
 
+    ''' <summary>The checkout the tests were built in (tests/bin/Debug/net48 lies four levels below it).</summary>
+    Private ReadOnly Repository As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
+
     Public ReadOnly Property Root As String
         Get
-            Dim repository As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
-            Return Path.Combine(If(Environment.GetEnvironmentVariable("RUN_DIR"), Path.Combine(repository, ".run")), "site")
+            Return Path.Combine(If(Environment.GetEnvironmentVariable("RUN_DIR"), Path.Combine(Repository, ".run")), "site")
         End Get
     End Property
 
@@ -23,8 +25,7 @@ Public Module Site
         File.WriteAllText(SiteFile("App_Data/SetupStage.txt"), stage)
         File.WriteAllText(SiteFile("App_Data/HighAvailability.txt"), role)
         File.Delete(SiteFile("App_Data/InstallLog.txt"))
-        Dim repository As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
-        File.Copy(Path.Combine(repository, "site", "web.config"), SiteFile("web.config"), True)
+        File.Copy(Path.Combine(Repository, "site", "web.config"), SiteFile("web.config"), True)
     End Sub
 
     Public ReadOnly Property SaPassword As String
