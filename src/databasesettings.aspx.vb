@@ -109,8 +109,8 @@ Public Class setup_databasesettings
             Passwordstate.Setup.UpdateInstallLogFile("Started executing ModifyScriptFiles() on 'Create New Database' tab.")
             ' The substitution has to finish before ApplyDBScripts, because that method runs
             ' create_sql_account.sql as it stands on disk. ModifyScriptFiles catches and reports
-            ' its own errors, so the apply step still runs after a failed substitution.
-            ModifyScriptFiles()
+            ' its own errors; after a failed substitution Next stops here, before any script runs.
+            If Not ModifyScriptFiles() Then Exit Sub
             Passwordstate.Setup.UpdateInstallLogFile("Finished executing ModifyScriptFiles() on 'Create New Database' tab.")
             DebugLog.Text = DebugLog.Text & "Finished execution of ModifyScriptFiles()..." & vbCr
 
@@ -139,7 +139,7 @@ Public Class setup_databasesettings
 
             Passwordstate.Setup.UpdateInstallLogFile("Started executing ModifyScriptFiles2() on 'Connect to Existing Database' tab.")
             Passwordstate.Setup.UpdateInstallLogFile("Database Location " & DBLocation.SelectedValue.ToString & " selected.")
-            ModifyScriptFiles2()
+            If Not ModifyScriptFiles2() Then Exit Sub
             Passwordstate.Setup.UpdateInstallLogFile("Finished executing ModifyScriptFiles2() on 'Connect to Existing Database' tab.")
             DebugLog.Text = DebugLog.Text & "Finished execution of ModifyScriptFiles()..." & vbCr
 
@@ -176,8 +176,9 @@ Public Class setup_databasesettings
         ' attempt to query the IP Address of the Database Server
         DebugLog.Text = "Resolving host name of database server..." & vbCr
 
-        ' Check the database server and instance name for semicolons
-        If DatabaseServerName.Text.IndexOf(";") <> -1 Or InstanceName.Text.IndexOf(";") <> -1 Or SQLLoginName.Text.IndexOf(";") <> -1 Then
+        ' Check the server, instance, login and database names on both tabs for semicolons
+        If DatabaseServerName.Text.IndexOf(";") <> -1 Or InstanceName.Text.IndexOf(";") <> -1 Or SQLLoginName.Text.IndexOf(";") <> -1 Or
+           DatabaseServerName2.Text.IndexOf(";") <> -1 Or InstanceName2.Text.IndexOf(";") <> -1 Or SQLLoginName2.Text.IndexOf(";") <> -1 Or DatabaseName.Text.IndexOf(";") <> -1 Then
             RadAjaxManager1.Alert("Please do not use semicolons in any of the fields on this screen as it interferes with database connection strings.")
         Else
             If Tab = "Create New Database" Then
@@ -215,7 +216,11 @@ Public Class setup_databasesettings
     End Function
 
 
-    Sub ModifyScriptFiles()
+    ''' <summary>
+    ''' Writes the generated account into create_sql_account.sql and web.config. Returns False,
+    ''' after reporting the error, when either file cannot be read or written.
+    ''' </summary>
+    Function ModifyScriptFiles() As Boolean
 
         Try
             Dim DBPassword As String = "passwordstate_user"
@@ -282,6 +287,7 @@ Public Class setup_databasesettings
 
             ' Update the web.config file with the settings above
             WriteTextFile("/web.config", ScriptFileResults)
+            Return True
 
         Catch exp As Exception
             ' StatusLabel is a Label, which renders its Text as-is, so the exception message is
@@ -289,16 +295,21 @@ Public Class setup_databasesettings
             StatusLabel.Text = HttpUtility.HtmlEncode(exp.Message)
             DebugLog.Text = DebugLog.Text & exp.Message
             RadAjaxManager1.Alert("An error has occurred testing the login credentials you specified. Please either check the help documentation on this screen, or look on the 'Database Creation Log' tab for error details.")
+            ' Puts the placeholders back into create_sql_account.sql, so that Next again writes
+            ' one new password into both files.
+            CopySQLAccountFiles()
+            Return False
         End Try
 
-    End Sub
+    End Function
 
 
     ''' <summary>
     ''' Rewrites web.config for the existing-database tab, using the login, password and database
-    ''' name the user typed.
+    ''' name the user typed. Returns False, after reporting the error, when web.config cannot be
+    ''' read or written.
     ''' </summary>
-    Sub ModifyScriptFiles2()
+    Function ModifyScriptFiles2() As Boolean
         ' ******** Modify the web.config file with the new Database Server Name, Database Name and SQL Account details ******** 
 
         ' Open related file and read the create
@@ -344,19 +355,21 @@ Public Class setup_databasesettings
 
             ' Update the web.config file with the settings above
             WriteTextFile("/web.config", ScriptFileResults)
+            Return True
 
         Catch exp As Exception
             StatusLabel.Text = HttpUtility.HtmlEncode(exp.Message)
             DebugLog.Text = DebugLog.Text & exp.Message
             RadAjaxManager1.Alert("An error has occurred testing the login credentials you specified. Please either check the help documentation on this screen, or look on the 'Database Creation Log' tab for error details.")
+            Return False
         End Try
 
-    End Sub
+    End Function
 
 
     ''' <summary>
     ''' Takes an application-relative path and maps it. File.CreateText replaces any existing file.
-    ''' Errors are only appended to DebugLog and are not passed back to the caller.
+    ''' Errors are passed back to the caller, which reports them in DebugLog.
     ''' </summary>
     Sub WriteTextFile(ByVal strFileNameAndPath As String, ByVal strContents As String)
         ' ******** Write out to the updated sql scripts ******** 
@@ -369,7 +382,7 @@ Public Class setup_databasesettings
 
             SqlAcctFileCreator.Close()
         Catch exp As Exception
-            DebugLog.Text = DebugLog.Text & exp.Message
+            Throw
         End Try
     End Sub
 
@@ -993,17 +1006,18 @@ Public Class setup_databasesettings
         ' Catalog=passwordstate" on that path.
         SqlConnectString = "Provider=SQLNCLI11;Data Source=" & SQLServerName & ";Initial Catalog=master;Persist Security Info=True;User ID=" & SQLLoginName.Text & ";Password=" & Password.Text
 
-        ' Hook up to the SQL Server
+        ' Hook up to the SQL Server. Using disposes of the connection and the command, also when the
+        ' script fails.
         SQLConnection = New OleDbConnection(SqlConnectString)
-        SQLConnection.Open()
+        Using SQLConnection
+            SQLConnection.Open()
 
-        ' Issue the script to the SQL server
-        SqlCmd = New OleDbCommand("USE [passwordstate]" & vbCr & vbCr & strSQLScript, SQLConnection)
-        SqlCmd.ExecuteNonQuery()
-
-        ' Clean house
-        SqlCmd.Dispose()
-        SQLConnection.Dispose()
+            ' Issue the script to the SQL server
+            SqlCmd = New OleDbCommand("USE [passwordstate]" & vbCr & vbCr & strSQLScript, SQLConnection)
+            Using SqlCmd
+                SqlCmd.ExecuteNonQuery()
+            End Using
+        End Using
 
     End Sub
 
@@ -1027,17 +1041,18 @@ Public Class setup_databasesettings
 
         SqlConnectString = "Provider=SQLNCLI11;Data Source=" & SQLServerName & ";Initial Catalog=master;Persist Security Info=True;User ID=" & SQLLoginName.Text & ";Password=" & Password.Text
 
-        ' Hook up to the SQL Server
+        ' Hook up to the SQL Server. Using disposes of the connection and the command, also when the
+        ' script fails.
         SQLConnection = New OleDbConnection(SqlConnectString)
-        SQLConnection.Open()
+        Using SQLConnection
+            SQLConnection.Open()
 
-        ' Issue the script to the SQL server
-        SqlCmd = New OleDbCommand(strSQLScript, SQLConnection)
-        SqlCmd.ExecuteNonQuery()
-
-        ' Clean house
-        SqlCmd.Dispose()
-        SQLConnection.Dispose()
+            ' Issue the script to the SQL server
+            SqlCmd = New OleDbCommand(strSQLScript, SQLConnection)
+            Using SqlCmd
+                SqlCmd.ExecuteNonQuery()
+            End Using
+        End Using
 
     End Sub
 
@@ -1063,17 +1078,18 @@ Public Class setup_databasesettings
         ' whatever catalog was typed on the second tab.
         SqlConnectString = "Provider=SQLNCLI11;Data Source=" & SQLServerName & ";Initial Catalog=" & DatabaseName.Text & ";Persist Security Info=True;User ID=" & SQLLoginName2.Text & ";Password=" & Password2.Text
 
-        ' Hook up to the SQL Server
+        ' Hook up to the SQL Server. Using disposes of the connection and the command, also when the
+        ' script fails.
         SQLConnection = New OleDbConnection(SqlConnectString)
-        SQLConnection.Open()
+        Using SQLConnection
+            SQLConnection.Open()
 
-        ' Issue the script to the SQL server
-        SqlCmd = New OleDbCommand(strSQLScript, SQLConnection)
-        SqlCmd.ExecuteNonQuery()
-
-        ' Clean house
-        SqlCmd.Dispose()
-        SQLConnection.Dispose()
+            ' Issue the script to the SQL server
+            SqlCmd = New OleDbCommand(strSQLScript, SQLConnection)
+            Using SqlCmd
+                SqlCmd.ExecuteNonQuery()
+            End Using
+        End Using
 
     End Sub
 

@@ -28,6 +28,14 @@ Public Module Site
         File.Copy(Path.Combine(Repository, "site", "web.config"), SiteFile("web.config"), True)
     End Sub
 
+    ''' <summary>Makes a deployed file unwritable, even for root (chattr +i), or writable again.</summary>
+    Public Sub Lock(ByVal name As String, ByVal locked As Boolean)
+        Using chattr As Process = Process.Start("chattr", If(locked, "+i ", "-i ") & SiteFile(name))
+            chattr.WaitForExit()
+            Assert.Equal(0, chattr.ExitCode)
+        End Using
+    End Sub
+
     Public ReadOnly Property SaPassword As String
         Get
             Return Environment.GetEnvironmentVariable("SQL_SA_PASSWORD")
