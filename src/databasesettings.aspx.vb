@@ -373,17 +373,13 @@ Public Class setup_databasesettings
     ''' </summary>
     Sub WriteTextFile(ByVal strFileNameAndPath As String, ByVal strContents As String)
         ' ******** Write out to the updated sql scripts ******** 
-        Try
-            Dim FilePath As String = Server.MapPath(strFileNameAndPath)
-            Dim SqlAcctFileCreator As StreamWriter = File.CreateText(FilePath)
+        Dim FilePath As String = Server.MapPath(strFileNameAndPath)
+        Dim SqlAcctFileCreator As StreamWriter = File.CreateText(FilePath)
 
-            SqlAcctFileCreator.Write(strContents)
-            SqlAcctFileCreator.Flush()
+        SqlAcctFileCreator.Write(strContents)
+        SqlAcctFileCreator.Flush()
 
-            SqlAcctFileCreator.Close()
-        Catch exp As Exception
-            Throw
-        End Try
+        SqlAcctFileCreator.Close()
     End Sub
 
 
