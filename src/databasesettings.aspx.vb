@@ -223,7 +223,7 @@ Public Class setup_databasesettings
     Function ModifyScriptFiles() As Boolean
 
         Try
-            Dim DBPassword As String = "passwordstate_user"
+            Dim DBLoginName As String = "passwordstate_user"
             ' This single generated password goes into both create_sql_account.sql and web.config.
             ' Generating it separately for each file would leave the SQL login and the stored
             ' connection string with different passwords.
@@ -242,7 +242,7 @@ Public Class setup_databasesettings
             ScriptFileContents = StreamReader.ReadToEnd()
 
             ' Add the new account password and name to the file
-            ScriptFileResults = ScriptFileContents.Replace("[SQLLOGINNAME]", DBPassword)
+            ScriptFileResults = ScriptFileContents.Replace("[SQLLOGINNAME]", DBLoginName)
             ScriptFileResults = ScriptFileResults.Replace("[PASSWORD]", DBUserPassword)
 
             ' The reader is closed before WriteTextFile reopens the same path for writing. While
@@ -277,7 +277,7 @@ Public Class setup_databasesettings
             End If
 
             ' Add the new account password and name to the file
-            ScriptFileResults = ScriptFileContents.Replace("[SQLLOGINNAME]", DBPassword)
+            ScriptFileResults = ScriptFileContents.Replace("[SQLLOGINNAME]", DBLoginName)
             ScriptFileResults = ScriptFileResults.Replace("[PASSWORD]", DBUserPassword)
             ScriptFileResults = ScriptFileResults.Replace("[SERVERNAME]", System.Security.SecurityElement.Escape(SQLServerName))
 
@@ -374,12 +374,12 @@ Public Class setup_databasesettings
     Sub WriteTextFile(ByVal strFileNameAndPath As String, ByVal strContents As String)
         ' ******** Write out to the updated sql scripts ******** 
         Dim FilePath As String = Server.MapPath(strFileNameAndPath)
-        Dim SqlAcctFileCreator As StreamWriter = File.CreateText(FilePath)
+        Dim FileWriter As StreamWriter = File.CreateText(FilePath)
 
-        SqlAcctFileCreator.Write(strContents)
-        SqlAcctFileCreator.Flush()
+        FileWriter.Write(strContents)
+        FileWriter.Flush()
 
-        SqlAcctFileCreator.Close()
+        FileWriter.Close()
     End Sub
 
 
