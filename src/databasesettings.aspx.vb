@@ -138,7 +138,7 @@ Public Class setup_databasesettings
             DebugLog.Text = DebugLog.Text & "Starting execution Of ModifyScriptFiles()..." & vbCr
 
             Passwordstate.Setup.UpdateInstallLogFile("Started executing ModifyScriptFiles2() on 'Connect to Existing Database' tab.")
-            Passwordstate.Setup.UpdateInstallLogFile("Database Location " & DBLocation.SelectedValue.ToString & " selected.")
+            Passwordstate.Setup.UpdateInstallLogFile("Database Location " & DBLocation.SelectedValue & " selected.")
             If Not ModifyScriptFiles2() Then Exit Sub
             Passwordstate.Setup.UpdateInstallLogFile("Finished executing ModifyScriptFiles2() on 'Connect to Existing Database' tab.")
             DebugLog.Text = DebugLog.Text & "Finished execution of ModifyScriptFiles()..." & vbCr
@@ -267,7 +267,7 @@ Public Class setup_databasesettings
             ' A blank instance, or MSSQLSERVER in any case (the default instance name), gives the
             ' host alone. Any other instance is appended, e.g. db01 + SQL2019 -> db01\SQL2019.
             If (InstanceName.Text <> "") Then
-                If (InstanceName.Text.ToString.ToLower = "mssqlserver") Then
+                If (InstanceName.Text.ToLower = "mssqlserver") Then
                     SQLServerName = DatabaseServerName.Text
                 Else
                     SQLServerName = DatabaseServerName.Text & "\" & InstanceName.Text
@@ -327,7 +327,7 @@ Public Class setup_databasesettings
 
             ' Same server-name rule as ModifyScriptFiles, applied to the second tab's fields.
             If (InstanceName2.Text <> "") Then
-                If (InstanceName2.Text.ToString.ToLower = "mssqlserver") Then
+                If (InstanceName2.Text.ToLower = "mssqlserver") Then
                     SQLServerName = DatabaseServerName2.Text
                 Else
                     SQLServerName = DatabaseServerName2.Text & "\" & InstanceName2.Text
@@ -339,8 +339,7 @@ Public Class setup_databasesettings
             ' Add the new account password and name to the file
             ScriptFileResults = ScriptFileContents.Replace("[SQLLOGINNAME]", System.Security.SecurityElement.Escape(SQLLoginName2.Text))
 
-            Dim NewPass As String = System.Security.SecurityElement.Escape(Password2.Text)
-            ScriptFileResults = ScriptFileResults.Replace("[PASSWORD]", NewPass)
+            ScriptFileResults = ScriptFileResults.Replace("[PASSWORD]", System.Security.SecurityElement.Escape(Password2.Text))
 
             ScriptFileResults = ScriptFileResults.Replace("[SERVERNAME]", System.Security.SecurityElement.Escape(SQLServerName))
             ' This replacement only takes effect if web.config still contains the literal text
@@ -494,7 +493,6 @@ Public Class setup_databasesettings
 
 
     Sub TestDatabaseConnection()
-        Dim SqlString As String = ""
         Dim boolSpecialCharacterFound As Boolean = False
         Dim stPassword As String = ""
 
@@ -541,7 +539,6 @@ Public Class setup_databasesettings
 
 
     Sub TestDatabaseConnection2()
-        Dim SqlString As String = ""
         Dim boolSpecialCharacterFound As Boolean = False
         Dim stPassword As String = ""
 
@@ -987,7 +984,7 @@ Public Class setup_databasesettings
         ' Same server-name rule, repeated here because each execute method builds its own
         ' connection string.
         If (InstanceName.Text <> "") Then
-            If (InstanceName.Text.ToString.ToLower = "mssqlserver") Then
+            If (InstanceName.Text.ToLower = "mssqlserver") Then
                 SQLServerName = DatabaseServerName.Text
             Else
                 SQLServerName = DatabaseServerName.Text & "\" & InstanceName.Text
@@ -1026,7 +1023,7 @@ Public Class setup_databasesettings
         Dim SQLServerName As String = ""
 
         If (InstanceName.Text <> "") Then
-            If (InstanceName.Text.ToString.ToLower = "mssqlserver") Then
+            If (InstanceName.Text.ToLower = "mssqlserver") Then
                 SQLServerName = DatabaseServerName.Text
             Else
                 SQLServerName = DatabaseServerName.Text & "\" & InstanceName.Text
@@ -1061,7 +1058,7 @@ Public Class setup_databasesettings
         Dim SQLServerName As String = ""
 
         If (InstanceName2.Text <> "") Then
-            If (InstanceName2.Text.ToString.ToLower = "mssqlserver") Then
+            If (InstanceName2.Text.ToLower = "mssqlserver") Then
                 SQLServerName = DatabaseServerName2.Text
             Else
                 SQLServerName = DatabaseServerName2.Text & "\" & InstanceName2.Text
