@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Text.RegularExpressions
 
-''' <summary>Jobs 5 and 6: Next on both tabs installs the database and moves the wizard on.</summary>
+''' <summary>Next on both tabs installs the database and moves the wizard on.</summary>
 Public Class NextTests
 
     <Fact>

@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Job 1: opening the page; job 7's head script.</summary>
+''' <summary>Opening the page, and its head script.</summary>
 Public Class OpenPageTests
 
     <Fact>

@@ -1,6 +1,6 @@
 Imports System.IO
 
-''' <summary>Job 2: the tab strip drives the multipage; the stand-in's alerts.</summary>
+''' <summary>The tab strip drives the multipage; the stand-in's alerts.</summary>
 Public Class TabTests
 
     <Fact>

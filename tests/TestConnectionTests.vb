@@ -1,4 +1,4 @@
-''' <summary>Jobs 3 and 4: Test Connection on both tabs, and the error paths it checks.</summary>
+''' <summary>Test Connection on both tabs, and the error paths it checks.</summary>
 Public Class TestConnectionTests
 
     Public Const BlankDatabase As String = "blank_db"
